@@ -481,7 +481,7 @@ Public Class frmMain
                 ' The skey cookie is turned into the g_tk query value. This first request asks for
                 ' only 10 posts, to learn the total count.
                 strSkey = g_tk.GetSkey(strLoginCookies)
-                strSkey = g_tk.c(strSkey)
+                strSkey = g_tk.get_gtk(strSkey)
                 Dim strUrl1 As String = "http://b.qzone.qq.com/cgi-bin/blognew/get_abs?hostUin=" & QQ & "&blogType=0&statYear=2012&reqInfo=7&pos=0&num=10&sortType=0&g_tk=" & strSkey
                 Dim strLoginHtmls As String = GetHtml(strUrl1, strLoginCookies)
                 intCount = GetArtCount(strLoginHtmls)
@@ -628,7 +628,7 @@ Public Class frmMain
 
         ' Create a comparer.
         LstViewList.ListViewItemSorter =
-            New ListViewComparer(e.Column, sort_order)
+            New ListViewItemComparer(e.Column, sort_order)
 
         ' Sort.
         LstViewList.Sort()
@@ -1113,7 +1113,7 @@ Public Class frmMain
                     MsgBox("没有查找到当前QQ号码的日志备份，请先备份日志；如果已进行备份操作，请确认对QQBak.mdb文件有写入权限！", MsgBoxStyle.Information, "导出失败")
                     Exit Sub
                 ElseIf con2 > 0 Then
-                    Dim strPath As String = QQ & "\" & "Img\"
+                    Dim strPath As String = Path.Combine(QQ, "Img")
                     If Directory.Exists(strPath) = False Then
                         Directory.CreateDirectory(strPath)
                     End If
@@ -1134,12 +1134,12 @@ Public Class frmMain
                         Dim strClassDir As String = ToFileName(strArtClass)
                         Dim strTitleFile As String = ToFileName(strArtTitle)
 
-                        If Directory.Exists(QQ & "\" & strClassDir) = False Then
-                            Directory.CreateDirectory(QQ & "\" & strClassDir)
+                        If Directory.Exists(Path.Combine(QQ, strClassDir)) = False Then
+                            Directory.CreateDirectory(Path.Combine(QQ, strClassDir))
                         End If
 
-                        If Directory.Exists(QQ & "\" & strClassDir & "\Img") = False Then
-                            Directory.CreateDirectory(QQ & "\" & strClassDir & "\Img")
+                        If Directory.Exists(Path.Combine(QQ, strClassDir, "Img")) = False Then
+                            Directory.CreateDirectory(Path.Combine(QQ, strClassDir, "Img"))
                         End If
 
                         ' Each class gets one link in the abstract part and one named anchor in
@@ -1157,11 +1157,11 @@ Public Class frmMain
 
                         Dim gtnl_Url As String
                         If exptype = "html" Then
-                            gtnl_Url = QQ & "\" & strClassDir & "\" & strTitleFile & ".htm"
+                            gtnl_Url = Path.Combine(QQ, strClassDir, strTitleFile & ".htm")
                         ElseIf exptype = "doc" Then
-                            gtnl_Url = QQ & "\" & strClassDir & "\" & strTitleFile & ".doc"
+                            gtnl_Url = Path.Combine(QQ, strClassDir, strTitleFile & ".doc")
                         Else
-                            gtnl_Url = QQ & "\" & strClassDir & "\" & strTitleFile & ".txt"
+                            gtnl_Url = Path.Combine(QQ, strClassDir, strTitleFile & ".txt")
                         End If
 
                         ' An existing file is never overwritten; it is logged as skipped.
@@ -1187,8 +1187,8 @@ Public Class frmMain
                                     ' InStr is 1-based and returns 0 when the text is absent, so >
                                     ' 1 also passes over a match at the very first character.
                                     If InStr(strArtContent, "<img") > 1 OrElse InStr(strArtContent, "orgSrc=" & """") > 1 Then
-                                        strArtContent = DownBlogPic(QQ & "\" & strClassDir & "\Img\", strArtContent)
-                                        strArtContent = DownQQPic(QQ & "\" & strClassDir & "\Img\", strArtContent)
+                                        strArtContent = DownBlogPic(Path.Combine(QQ, strClassDir, "Img") & Path.DirectorySeparatorChar, strArtContent)
+                                        strArtContent = DownQQPic(Path.Combine(QQ, strClassDir, "Img") & Path.DirectorySeparatorChar, strArtContent)
                                     End If
                                 End If
                                 ' Text export replaces the built page with the tag-stripped body
@@ -1211,10 +1211,10 @@ Public Class frmMain
                                     sw.Close()
                                 End Using
 
-                                ' The link drops everything up to the first backslash, making it
-                                ' relative to the number's folder. For example,
+                                ' The link drops everything up to the first directory separator,
+                                ' making it relative to the number's folder. For example,
                                 ' "12345\Diary\Post.htm" becomes "Diary\Post.htm".
-                                gntl_Ctn = gntl_Ctn & "<a href=" & """" & Mid(gtnl_Url, InStr(gtnl_Url, "\") + 1) & """>" & strArtTitle & "</a>" & "     (" + strArtPubTime + ")" & "<br />"
+                                gntl_Ctn = gntl_Ctn & "<a href=" & """" & Mid(gtnl_Url, InStr(gtnl_Url, Path.DirectorySeparatorChar) + 1) & """>" & strArtTitle & "</a>" & "     (" + strArtPubTime + ")" & "<br />"
 
                                 ' The index is rewritten after every exported post, so an
                                 ' interrupted run still leaves one covering the posts done so far.
@@ -1233,7 +1233,7 @@ Public Class frmMain
                 connect.Close()
             Next
             If MsgBox("恭喜，选定的日志导出完毕！点击确定打开导出文件目录。", vbInformation + MsgBoxStyle.OkCancel, "任务完成") = MsgBoxResult.Ok Then
-                System.Diagnostics.Process.Start(Directory.GetCurrentDirectory() & "\" & QQ)
+                System.Diagnostics.Process.Start(Path.Combine(Directory.GetCurrentDirectory(), QQ))
             End If
 
             ButExp.Enabled = True
@@ -1242,6 +1242,41 @@ Public Class frmMain
         End If
 
     End Sub
+
+    ''' <summary>
+    ''' Downloads the picture of each img tag's src="http…" into strDir; the page then shows the
+    ''' local copy.
+    ''' </summary>
+    Private Function DownBlogPic(ByVal strDir As String, ByVal strHtml As String) As String
+        Return DownImgPic(strDir, strHtml, "src")
+    End Function
+
+    ''' <summary>
+    ''' Downloads the picture of each img tag's orgSrc="…", where the server keeps the real
+    ''' picture, into strDir; the page then shows the local copy.
+    ''' </summary>
+    Private Function DownQQPic(ByVal strDir As String, ByVal strHtml As String) As String
+        Return DownImgPic(strDir, strHtml, "orgSrc")
+    End Function
+
+    ' Each download runs as bgWorker's "DownPic" job; a picture whose download fails keeps its
+    ' address, and Stop ends the downloads.
+    Private Function DownImgPic(ByVal strDir As String, ByVal strHtml As String, ByVal strAttr As String) As String
+        For Each theMatch As Match In Regex.Matches(strHtml, "<img[^>]*?\s" & strAttr & "=""(http[^""]+)""[^>]*>")
+            Dim strFile As String = Path.GetFileName(New Uri(theMatch.Groups(1).Value).LocalPath)
+            bgWorker.RunWorkerAsync(New String() {"DownPic", theMatch.Groups(1).Value, strDir & strFile})
+            While bgWorker.IsBusy
+                Application.DoEvents()
+            End While
+            If Mid(strHtmlCode, 1, 9) = "ERRCode01" Then
+                Exit For
+            ElseIf Mid(strHtmlCode, 1, 7) <> "ERRCode" Then
+                Dim strTag As String = Regex.Replace(theMatch.Value, "\ssrc=""[^""]*""", "")
+                strHtml = strHtml.Replace(theMatch.Value, strTag.Insert(4, " src=""Img/" & strFile & """"))
+            End If
+        Next
+        Return strHtml
+    End Function
 
     Private Sub ButSet_Click(sender As System.Object, e As System.EventArgs) Handles ButSet.Click
         If IsNumber(CmbQQNum.Text) = False Then

@@ -2,7 +2,7 @@ using System.Collections;
 using System.Windows.Forms;
 namespace QQBackup
 {
-	partial class ListViewItemComparer : IComparer
+	public partial class ListViewItemComparer : IComparer
 	{
         /// <summary>
         /// Column index to sort by, taken as given without range checks.
@@ -21,6 +21,14 @@ namespace QQBackup
         {
             col = column;
             sort = v_sort;
+        }
+        /// <summary>
+        /// Compares the two items' texts in column col, reversed when sort is SortOrder.Descending.
+        /// </summary>
+        public int Compare(object x, object y)
+        {
+            int result = string.Compare(((ListViewItem)x).SubItems[col].Text, ((ListViewItem)y).SubItems[col].Text);
+            return sort == (int)SortOrder.Descending ? -result : result;
         }
 	}
 }
