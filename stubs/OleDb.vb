@@ -13,7 +13,9 @@ Public Class OleDbConnection
 
     Public Sub New(ByVal connectionString As String)
         Dim strFile As String = Regex.Match(connectionString, "Data Source\s*=\s*([^;]+)", RegexOptions.IgnoreCase).Groups(1).Value.Trim
-        Connection = New SqliteConnection("Data Source=" & strFile.Replace("\", Path.DirectorySeparatorChar))
+        ' Jet lets one connection write while another still holds an unfinished reader: SQLite does
+        ' in WAL mode.
+        Connection = New SqliteConnection("Data Source=" & strFile.Replace("\", Path.DirectorySeparatorChar) & ";Journal Mode=WAL")
     End Sub
 
     Public ReadOnly Property State As ConnectionState
@@ -22,13 +24,8 @@ Public Class OleDbConnection
         End Get
     End Property
 
-    ' Jet lets one connection write while another still holds an unfinished reader: SQLite does in
-    ' WAL mode.
     Public Sub Open()
         Connection.Open()
-        Using command As New SqliteCommand("PRAGMA journal_mode=WAL", Connection)
-            command.ExecuteNonQuery()
-        End Using
     End Sub
 
     Public Sub Close()
