@@ -106,7 +106,7 @@ Module BinaryCalc
     Public Function SRA(ByVal sNum As Decimal, ByVal sDeg As Integer) As String
         Dim sBin As String
         '十进制转二进制
-        sBin = Dec2Bin(sNum)
+        sBin = Microsoft.VisualBasic.Right(Dec2Bin(sNum), 32)
         ' Prepending sign-bit copies and keeping the left 32 bits cuts the low bits: -8 shifted by
         ' 1 gives -4.
         Select Case Left(sBin, 1)
@@ -126,7 +126,7 @@ Module BinaryCalc
         ' Zeros are prepended whatever the sign, so -1 shifted by 1 gives 2147483647.
         Dim sBin As String
         '十进制转二进制
-        sBin = Dec2Bin(sNum)
+        sBin = Microsoft.VisualBasic.Right(Dec2Bin(sNum), 32)
         '前补0
         sBin = New String("0", sDeg) + sBin
         '取前32位

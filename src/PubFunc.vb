@@ -70,8 +70,18 @@ Module PubFunc
                 End Using
             End Using
         Catch ex As Exception
-            Return "ERRCode04:" & ex.Message
+            Return ErrCode04(ex)
         End Try
+    End Function
+
+    ' A failed request as the callers expect it. An error answer holds its connection until it is
+    ' closed.
+    Private Function ErrCode04(ByVal ex As Exception) As String
+        Dim webEx As WebException = TryCast(ex, WebException)
+        If webEx IsNot Nothing AndAlso webEx.Response IsNot Nothing Then
+            webEx.Response.Close()
+        End If
+        Return "ERRCode04:" & ex.Message
     End Function
 
     '空间日志总数，没有时为0
@@ -91,7 +101,7 @@ Module PubFunc
             End Using
             Return strFile
         Catch ex As Exception
-            Return "ERRCode04:" & ex.Message
+            Return ErrCode04(ex)
         End Try
     End Function
 

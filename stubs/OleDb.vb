@@ -66,12 +66,17 @@ Public Class OleDbCommand
         Return command
     End Function
 
+    ' A statement left unfinished would keep the connection's later writes from being committed.
     Public Function ExecuteNonQuery() As Integer
-        Return Prepare().ExecuteNonQuery()
+        Using command As SqliteCommand = Prepare()
+            Return command.ExecuteNonQuery()
+        End Using
     End Function
 
     Public Function ExecuteScalar() As Object
-        Return Prepare().ExecuteScalar()
+        Using command As SqliteCommand = Prepare()
+            Return command.ExecuteScalar()
+        End Using
     End Function
 
     Public Function ExecuteReader() As OleDbDataReader
