@@ -70,10 +70,10 @@ Public Class LocalJobTests
                        form.LstViewList.Items.Add("1").SubItems.AddRange({"x", strTitle})
                    Next
                    Ui.Raise(form.LstViewList, "OnColumnClick", New ColumnClickEventArgs(2))
-                   Assert.Equal({"a", "b", "c"}, form.LstViewList.Items.Cast(Of ListViewItem).Select(Function(i) i.SubItems(2).Text))
+                   Assert.Equal({"a", "b", "c"}, Ui.Column(form, 2))
                    Assert.Equal("↑ 日志标题", form.LstViewList.Columns(2).Text)
                    Ui.Raise(form.LstViewList, "OnColumnClick", New ColumnClickEventArgs(2))
-                   Assert.Equal({"c", "b", "a"}, form.LstViewList.Items.Cast(Of ListViewItem).Select(Function(i) i.SubItems(2).Text))
+                   Assert.Equal({"c", "b", "a"}, Ui.Column(form, 2))
                    Assert.Equal("↓ 日志标题", form.LstViewList.Columns(2).Text)
                End Sub)
     End Sub
@@ -126,11 +126,11 @@ Public Class LocalJobTests
                    form.TxtKey.Text = "春"
                    form.CmbType.Text = "标题"
                    form.ButSearch.PerformClick()
-                   Assert.Equal({"11"}, form.LstViewList.Items.Cast(Of ListViewItem).Select(Function(i) i.SubItems(5).Text))
+                   Assert.Equal({"11"}, Ui.Column(form, 5))
                    form.TxtKey.Text = "下雨"
                    form.CmbType.Text = "内容"
                    form.ButSearch.PerformClick()
-                   Assert.Equal({"12"}, form.LstViewList.Items.Cast(Of ListViewItem).Select(Function(i) i.SubItems(5).Text))
+                   Assert.Equal({"12"}, Ui.Column(form, 5))
                    form.TxtKey.Text = "秋"
                    form.ButSearch.PerformClick()
                    Assert.Equal("提示信息|没有查询到相关内容！", Ui.Boxes.Last())

@@ -12,10 +12,6 @@ Public Class ServerJobTests
         form.ButGetList.PerformClick()
     End Sub
 
-    Private Shared Function Column(form As frmMain, intColumn As Integer) As String()
-        Return form.LstViewList.Items.Cast(Of ListViewItem).Select(Function(i) i.SubItems(intColumn).Text).ToArray()
-    End Function
-
     Private Shared Function Stored(strQQ As String) As List(Of String)
         Return Ui.Sql("SELECT ArtBlogId FROM Art WHERE QQ=? ORDER BY ArtBlogId", strQQ)
     End Function
@@ -47,7 +43,7 @@ Public Class ServerJobTests
                    Download(form, "10001")
                    Dim first As ListViewItem = form.LstViewList.Items(0)
                    Assert.Equal({"1", "日记", "春天的第一篇日记", CStr(New Date(2010, 3, 1, 9, 15, 0)), "3", "1288001001", "10001", "0", "0", "0"}, first.SubItems.Cast(Of ListViewItem.ListViewSubItem).Select(Function(s) s.Text))
-                   Assert.Equal({"0", "0", "0", "1", "0"}, Column(form, 9))
+                   Assert.Equal({"0", "0", "0", "1", "0"}, Ui.Column(form, 9))
                    Assert.True(form.ButBak.Enabled)
                End Sub)
     End Sub
@@ -58,7 +54,7 @@ Public Class ServerJobTests
         Config("10001", "1", "html", "0")
         Ui.Run(Sub()
                    Download(form, "10001")
-                   Assert.Equal({"1288001001", "1288001002", "1288001003", "1288001005"}, Column(form, 5))
+                   Assert.Equal({"1288001001", "1288001002", "1288001003", "1288001005"}, Ui.Column(form, 5))
                End Sub)
     End Sub
 

@@ -158,6 +158,11 @@ Public Class Ui
         control.GetType().GetMethod(strMethod, BindingFlags.NonPublic Or BindingFlags.Instance, Nothing, {args.GetType()}, Nothing).Invoke(control, {args})
     End Sub
 
+    ' The texts of one column of the main window's list.
+    Public Shared Function Column(form As frmMain, intColumn As Integer) As String()
+        Return form.LstViewList.Items.Cast(Of ListViewItem).Select(Function(i) i.SubItems(intColumn).Text).ToArray()
+    End Function
+
     ' The value of one of the form's private fields.
     Public Shared Function Field(form As Object, strName As String) As Object
         Return form.GetType().GetField(strName, BindingFlags.NonPublic Or BindingFlags.Instance).GetValue(form)
