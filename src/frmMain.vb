@@ -773,10 +773,10 @@ Public Class frmMain
             End If
 
             ' BlogEffect "0" or "1" keeps reposts (ZzFlag "1") out of the backup; with "0" they
-            ' were never listed.
+            ' were never listed. A stored row (offline or search list) has no ZzFlag and stays.
             If GetColValue("config", "BlogEffect") = "0" OrElse GetColValue("config", "BlogEffect") = "1" Then
                 For Each chkItem As ListViewItem In chkItems
-                    If chkItem.SubItems(9).Text = "1" Then
+                    If chkItem.SubItems.Count > 9 AndAlso chkItem.SubItems(9).Text = "1" Then
                         chkItem.Checked = False
                     End If
                 Next
@@ -1068,11 +1068,12 @@ Public Class frmMain
 
             Dim gntl_Ctn As String = ""
 
-            ' Reposts (ZzFlag "1") are exported only when BlogEffect is "3".
+            ' Reposts (ZzFlag "1") are exported only when BlogEffect is "3"; a stored row (offline
+            ' or search list) has no ZzFlag and stays.
             If GetColValue("config", "BlogEffect") <> "3" Then
 
                 For Each chkItem As ListViewItem In chkItems
-                    If chkItem.SubItems(9).Text = "1" Then
+                    If chkItem.SubItems.Count > 9 AndAlso chkItem.SubItems(9).Text = "1" Then
                         chkItem.Checked = False
                     End If
                 Next

@@ -139,6 +139,21 @@ Public Class LocalJobTests
     End Sub
 
     <Fact>
+    Public Sub OfflineExportWithBlogEffect2WritesTheStoredPost()
+        Dim form As frmMain = Ui.Start()
+        Ui.Sql("INSERT INTO Config(QQ,GetType,BakType,ExpType,IsDownPic,BlogEffect) VALUES('10001','2','1','html',1,'2')")
+        AddPost("10001", 11, "春天", "日记", "<p>花开</p>")
+        Ui.Run(Sub()
+                   QQ = "10001"
+                   form.ButBrow.PerformClick()
+                   Ui.Answers.Enqueue(DialogResult.Cancel)
+                   form.ButExp.PerformClick()
+                   Assert.StartsWith("任务完成|", Ui.Boxes.Last())
+               End Sub)
+        Assert.Contains("<title>春天</title>", File.ReadAllText(Path.Combine("10001", "日记", "春天.htm")))
+    End Sub
+
+    <Fact>
     Public Sub SearchWarnsWithoutKeywordOrScope()
         Dim form As frmMain = Ui.Start()
         AddPost("10001", 11, "春天", "日记", "<p>花开</p>")
