@@ -52,8 +52,9 @@ Module BinaryCalc
                 Loop Until Int(sDec / 2) = 1
                 sTemp = (Right(sDec, 1) Mod 2) & sTemp
                 ' The loop stops at a quotient of 2 or 3; after its low bit, the leading 1 is the
-                ' final quotient. Example: 6 gives "1" & "10" = 110.
-                Dec2Bin = New String("0", (32 - Len(sTemp))) & "1" & sTemp
+                ' final quotient. Example: 6 gives "1" & "10" = 110. From 2^33 on there is no
+                ' padding and the result is longer than 33 digits; callers keep the low bits.
+                Dec2Bin = New String("0", Math.Max(0, 32 - Len(sTemp))) & "1" & sTemp
                 '10进制负数转换成2进制为：求出正得2进制，取反+1
             Case Is < 0
                 Dec2Bin = Dec2Bin(-sDec)
@@ -74,8 +75,9 @@ Module BinaryCalc
                 Next
             Case "1"
                 '2进制负数为.先取反加一，再*-1
+                ' A leading 0 keeps the magnitude positive: 1 followed by zeros negates to itself.
                 sBin = PlusOne(OppoBin(sBin))
-                Bin2Dec = -Bin2Dec(sBin)
+                Bin2Dec = -Bin2Dec("0" & sBin)
         End Select
     End Function
 

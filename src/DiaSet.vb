@@ -73,17 +73,18 @@ Public Class DiaSet
 
     ''' <summary>
     ''' Text export has no pictures, so the download box is cleared and locked; switching to another
-    ''' format re-checks it.
+    ''' format re-checks it, unless mobile mode still forbids pictures.
     ''' </summary>
     Private Sub RadButTxt_CheckedChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles RadButTxt.CheckedChanged
-        ChkBoxDownPic.Enabled = Not (RadButTxt.Checked)
-        ChkBoxDownPic.Checked = Not (RadButTxt.Checked)
+        ChkBoxDownPic.Enabled = Not (RadButTxt.Checked OrElse RadButIpad.Checked)
+        ChkBoxDownPic.Checked = Not (RadButTxt.Checked OrElse RadButIpad.Checked)
     End Sub
 
     Private Sub DiaSet_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
         If frmMain.CmbQQNum.Text = "" Then
             MsgBox("请先输入QQ号码再配置参数！", MsgBoxStyle.Information Or MsgBoxStyle.OkOnly, "错误信息")
             Me.Close()
+            Exit Sub
         Else
             QQ = frmMain.CmbQQNum.Text
         End If
@@ -164,8 +165,8 @@ Public Class DiaSet
 
 
     Private Sub RadButIpad_CheckedChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles RadButIpad.CheckedChanged
-        ChkBoxDownPic.Enabled = Not (RadButIpad.Checked)
-        ChkBoxDownPic.Checked = Not (RadButIpad.Checked)
+        ChkBoxDownPic.Enabled = Not (RadButIpad.Checked OrElse RadButTxt.Checked)
+        ChkBoxDownPic.Checked = Not (RadButIpad.Checked OrElse RadButTxt.Checked)
     End Sub
 
     ''' <summary>

@@ -302,7 +302,7 @@ Public Class frmMain
     End Function
 
     Private Sub frmMain_VisibleChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles Me.VisibleChanged
-        If File.Exists("QQBak.mdb") = False Then
+        If File.Exists(Path.Combine(System.Windows.Forms.Application.StartupPath, "QQBak.mdb")) = False Then
             MsgBox("重要配置文件不存在，请联系晨星软件寻求技术支持！" & vbLf & "QQ:123456789 http://www.chenxing.example", MsgBoxStyle.Critical, "重大错误")
             Me.Close()
         Else
@@ -444,6 +444,7 @@ Public Class frmMain
         Static IsLogin As Boolean
         Static TxtQQ As String
         Dim i As Integer
+        Dim bolExp As Boolean = ButExp.Enabled
 
         Try
 
@@ -584,6 +585,13 @@ Public Class frmMain
             IsLogin = False
         Catch ex As Exception
             MsgBox("获取日志列表时出现了以下错误：" + vbCrLf + ex.Message)
+        Finally
+            ' A download that was cancelled or failed gives back the controls it disabled.
+            If ButGetList.Enabled = False Then
+                CmbQQNum.Enabled = True
+                ButGetList.Enabled = True
+                ButExp.Enabled = bolExp
+            End If
         End Try
     End Sub
 
@@ -684,6 +692,7 @@ Public Class frmMain
                 Else
                     MsgBox("般若QQ日志备份工具提醒您，没有查询到日志的离线数据，请切换到在线模式下载后再使用离线阅读！", MsgBoxStyle.Information, "提示信息")
                 End If
+                connect.Close()
             End If
         End If
     End Sub
@@ -823,18 +832,21 @@ Public Class frmMain
                     bgWorker.CancelAsync()
                     TxtBoxLog.Text &= "备份日志过程被取消" & vbCrLf
                     MsgBox("备份日志过程被取消，请查看日志获取详细信息！", vbCritical, "取消操作")
+                    connect.Close()
                     Exit Sub
                 ElseIf strErrCode = "ERRCode02" Then
                     bgWorker.CancelAsync()
                     TxtBoxLog.Text &= "备份日志过程出现了以下错误：" & vbCrLf
                     TxtBoxLog.Text &= strHtmlCode & vbCrLf
                     MsgBox("备份日志过程出现了错误，请查看日志获取详细信息！", vbCritical, "操作出错")
+                    connect.Close()
                     Exit Sub
                 ElseIf strErrCode = "ERRCode04" Then
                     bgWorker.CancelAsync()
                     TxtBoxLog.Text &= "备份日志过程出现了以下错误：" & vbCrLf
                     TxtBoxLog.Text &= strHtmlCode & vbCrLf
                     MsgBox("备份日志过程出现了错误，请查看日志获取详细信息！", vbCritical, "下载代码出错")
+                    connect.Close()
                     Exit Sub
                 End If
 
@@ -846,11 +858,13 @@ Public Class frmMain
                     MsgBox("当前获取的日志异常，这是腾讯服务器的限制，建议您等待10分钟再试；如果可能，更换您的IP再尝试。" & vbCrLf & _
                            "如果备份大量日志，请设置成增量备份，这样可以避免重复备份。如果仍然有这个提示，请联系我们寻求技术支持。", _
                            MsgBoxStyle.Exclamation, "获取日志失败")
+                    connect.Close()
                     Exit Sub
                 ElseIf InStr(strHtml, "您的操作有异常") > 0 And InStr(strHtml, "errorTitle") > 0 Then
                     MsgBox("当前获取的日志异常，这是腾讯服务器的限制，建议您等待10分钟再试；如果可能，更换您的IP再尝试。" & vbCrLf & _
                            "如果备份大量日志，请设置成增量备份，这样可以避免重复备份。如果仍然有这个提示，请联系我们寻求技术支持。", _
                            MsgBoxStyle.Exclamation, "获取日志失败")
+                    connect.Close()
                     Exit Sub
                 End If
 
@@ -981,6 +995,7 @@ Public Class frmMain
             Else
                 MsgBox("没有查询到相关内容！", MsgBoxStyle.Information, "提示信息")
             End If
+            connect.Close()
         End If
 
     End Sub
@@ -1112,6 +1127,9 @@ Public Class frmMain
 
                 If con2 < 1 Then
                     MsgBox("没有查找到当前QQ号码的日志备份，请先备份日志；如果已进行备份操作，请确认对QQBak.mdb文件有写入权限！", MsgBoxStyle.Information, "导出失败")
+                    connect.Close()
+                    ButExp.Enabled = True
+                    ButBak.Enabled = True
                     Exit Sub
                 ElseIf con2 > 0 Then
                     Dim strPath As String = Path.Combine(QQ, "Img")

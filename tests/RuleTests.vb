@@ -19,7 +19,8 @@ Public Class RuleTests
         Assert.Equal("@kW3xYz9Ab", g_tk.GetSkey("uin=o10001; skey=@kW3xYz9Ab; p_skey=x"))
         Assert.Equal("ERROR!", g_tk.GetSkey("uin=o10001; p_skey=x"))
         Assert.Equal("ERROR!", g_tk.GetSkey("uin=o10001; skey=@kW3xYz9Ab"))
-        For Each strSkey As String In {"@kW3xYz9Ab", "@0a1B2c3D4", "ERROR!"}
+        ' The hash of "@bWEnAYNMy" passes 2^33 on the way.
+        For Each strSkey As String In {"@kW3xYz9Ab", "@0a1B2c3D4", "ERROR!", "@bWEnAYNMy"}
             Assert.Equal(ServerGtk(strSkey), g_tk.get_gtk(strSkey))
         Next
     End Sub
@@ -37,6 +38,7 @@ Public Class RuleTests
         Assert.Equal("1111", BinaryCalc.MinBin("0001"))
         Assert.Equal("12", BinaryCalc.SLA(3, 2))
         Assert.Equal("-16", BinaryCalc.SLL(-1, 4))
+        Assert.Equal("-2147483648", BinaryCalc.SLA(1, 31))
         Assert.Equal("-4", BinaryCalc.SRA(-8, 1))
         Assert.Equal("4", BinaryCalc.SRA(8, 1))
         Assert.Equal("2147483647", BinaryCalc.SRL(-1, 1))

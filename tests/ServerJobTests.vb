@@ -66,6 +66,10 @@ Public Class ServerJobTests
                    Assert.StartsWith("获取日志列表失败|获取空间日志失败", Ui.Boxes.Single())
                    Assert.Equal("http://user.qzone.qq.com/10009", form.WebBrw.Text)
                    Assert.Empty(form.LstViewList.Items)
+                   ' A download that fails half way leaves the number box and the button usable.
+                   Download(form, "10004")
+                   Assert.Contains("获取日志列表时出现了以下错误", Ui.Boxes.Last())
+                   Assert.True(form.CmbQQNum.Enabled AndAlso form.ButGetList.Enabled)
                End Sub)
     End Sub
 
@@ -124,6 +128,21 @@ Public Class ServerJobTests
                End Sub)
         Assert.Equal({"1288001001", "1288001002", "1288001003", "1288001005"}, Stored("10001"))
         Assert.Equal({"stored"}, Ui.Sql("SELECT ArtTitle FROM Art WHERE ArtBlogId=1288001002"))
+    End Sub
+
+    <Fact>
+    Public Sub FullBackupFromTheOfflineListWithBlogEffect1()
+        Dim form As frmMain = Ui.Start()
+        Config("10001", "1", "html", "1")
+        Ui.Sql("INSERT INTO Art(QQ,ArtTitle,ArtBlogId,ArtClass,ArtPubTime,ArtReNum) VALUES('10001','old',1288001005,'日记','2010-07-15',0)")
+        Ui.Run(Sub()
+                   Download(form, "10001")
+                   ' The offline list's rows carry no repost flag.
+                   form.ButBrow.PerformClick()
+                   form.ButBak.PerformClick()
+               End Sub)
+        Assert.Equal("任务完成|恭喜你，日志成功备份完毕:-)", Ui.Boxes.Last())
+        Assert.Contains("blogDetailDiv", Ui.Sql("SELECT ArtContent FROM Art WHERE QQ='10001'").Single())
     End Sub
 
     <Fact>

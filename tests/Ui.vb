@@ -26,7 +26,8 @@ Public Class Ui
         While Not Directory.Exists(Path.Combine(root, "stubs", "SampleSpace"))
             root = Path.GetDirectoryName(root)
         End While
-        ' The sample space, a space of 120 posts, and one whose page is the server's throttling page.
+        ' The sample space, a space of 120 posts, one whose page is the server's throttling page, and
+        ' one whose post has a date that doesn't parse.
         If Directory.Exists(DataDir) Then Directory.Delete(DataDir, True)
         Directory.CreateDirectory(Path.Combine(DataDir, "10001"))
         For Each strFile As String In Directory.GetFiles(Path.Combine(root, "stubs", "SampleSpace", "10001"))
@@ -37,6 +38,8 @@ Public Class Ui
         Directory.CreateDirectory(Path.Combine(DataDir, "10003"))
         File.WriteAllText(Path.Combine(DataDir, "10003", "list.txt"), "3001" & vbTab & "c" & vbTab & "busy" & vbTab & "2011-01-01 10:00:00" & vbTab & "0" & vbTab & "0")
         File.WriteAllText(Path.Combine(DataDir, "10003", "3001.htm"), "当前使用日志的用户过多 <div class=""busyblog""></div>")
+        Directory.CreateDirectory(Path.Combine(DataDir, "10004"))
+        File.WriteAllText(Path.Combine(DataDir, "10004", "list.txt"), "4001" & vbTab & "c" & vbTab & "t" & vbTab & "2011-13-45 10:00:00" & vbTab & "0" & vbTab & "0")
 
         Dim probe As New Sockets.TcpListener(IPAddress.Loopback, 0)
         probe.Start()
