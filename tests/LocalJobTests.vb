@@ -3,7 +3,7 @@
 ''' </summary>
 <Collection("ui")>
 Public Class LocalJobTests
-    Private Shared Sub AddPost(strQQ As String, intBlogId As Integer, strTitle As String, strClass As String, strContent As String)
+    Friend Shared Sub AddPost(strQQ As String, intBlogId As Integer, strTitle As String, strClass As String, strContent As String)
         Ui.Sql("INSERT INTO Art(QQ,ArtTitle,ArtBlogId,ArtClass,ArtContent,ArtPubTime,ArtReNum,BakTime) VALUES(?,?,?,?,?,?,?,?)", strQQ, strTitle, intBlogId, strClass, strContent, "2010-03-01 09:15:00", 2, "2026-12-16")
     End Sub
 

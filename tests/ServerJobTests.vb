@@ -134,7 +134,7 @@ Public Class ServerJobTests
     Public Sub FullBackupFromTheOfflineListWithBlogEffect1()
         Dim form As frmMain = Ui.Start()
         Config("10001", "1", "html", "1")
-        Ui.Sql("INSERT INTO Art(QQ,ArtTitle,ArtBlogId,ArtClass,ArtPubTime,ArtReNum) VALUES('10001','old',1288001005,'日记','2010-07-15',0)")
+        LocalJobTests.AddPost("10001", 1288001005, "old", "日记", "")
         Ui.Run(Sub()
                    Download(form, "10001")
                    ' The offline list's rows carry no repost flag.
