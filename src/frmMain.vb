@@ -17,24 +17,24 @@ Public Class frmMain
     ''' bit is set. Bit numbers under 32 are read from intBlogEffect1, the rest from intBlogEffect2.
     ''' </summary>
     Private Function getBlogEffect(ByVal intBlogEffect1 As Integer, ByVal intBlogEffect2 As Integer) As String()
-        Dim sys_effect1 As Integer
-        Dim sys_effect2 As Integer
+        Dim intBit As Integer
+        Dim intEffect As Integer
         Dim enumEffect(,) As String = {{"8", "审核不通过"}, {"22", "审核中"}, {"4", "顶"}, {"21", "荐"}, {"3", "转"}, {"28", "转"}, {"35", "转"}, {"36", "转"}}
         ' Length counts both columns, so 16 / 2 - 1 gives 7 and the result has eight entries,
         ' indices 0 to 7.
         Dim retBlogEffect(enumEffect.Length / 2 - 1) As String
         For i As Integer = 0 To enumEffect.Length / 2 - 1
-            sys_effect1 = enumEffect(i, 0)
-            If sys_effect1 < 32 Then
-                sys_effect2 = intBlogEffect1
+            intBit = enumEffect(i, 0)
+            If intBit < 32 Then
+                intEffect = intBlogEffect1
             Else
-                sys_effect2 = intBlogEffect2
+                intEffect = intBlogEffect2
             End If
 
             ' An Integer shift uses only the low five bits of the count, so 1 << 35 equals 1 << 3
             ' (8) and 1 << 36 equals 1 << 4 (16); both are tested against intBlogEffect2. A
             ' nonzero And result counts as True.
-            If (sys_effect2 And (1 << sys_effect1)) Then
+            If (intEffect And (1 << intBit)) Then
                 retBlogEffect(i) = "1"
             Else
                 retBlogEffect(i) = "0"
