@@ -109,9 +109,9 @@ Public Class frmMain
                         ArticleCmtNum = Regex.Match(theMatch.Result("$1"), """commentNum"":(\d+)").Result("$1")
                         LstViewList.Items(activeRow).SubItems.Add(ArticleCmtNum)
 
-                        Dim ArticleBolgId As String  '编号
-                        ArticleBolgId = Regex.Match(theMatch.Result("$1"), """blogId"":(\d+)").Result("$1")
-                        LstViewList.Items(activeRow).SubItems.Add(ArticleBolgId)
+                        Dim ArticleBlogId As String  '编号
+                        ArticleBlogId = Regex.Match(theMatch.Result("$1"), """blogId"":(\d+)").Result("$1")
+                        LstViewList.Items(activeRow).SubItems.Add(ArticleBlogId)
 
                         LstViewList.Items(activeRow).SubItems.Add(QQ) '所属QQ
                         LstViewList.Items(activeRow).SubItems.Add(effect1) 'Effect1
@@ -140,9 +140,9 @@ Public Class frmMain
                     ArticleCmtNum = Regex.Match(theMatch.Result("$1"), """commentNum"":(\d+)").Result("$1")
                     LstViewList.Items(activeRow).SubItems.Add(ArticleCmtNum)
 
-                    Dim ArticleBolgId As String  '编号
-                    ArticleBolgId = Regex.Match(theMatch.Result("$1"), """blogId"":(\d+)").Result("$1")
-                    LstViewList.Items(activeRow).SubItems.Add(ArticleBolgId)
+                    Dim ArticleBlogId As String  '编号
+                    ArticleBlogId = Regex.Match(theMatch.Result("$1"), """blogId"":(\d+)").Result("$1")
+                    LstViewList.Items(activeRow).SubItems.Add(ArticleBlogId)
 
                     LstViewList.Items(activeRow).SubItems.Add(QQ) '所属QQ
                     LstViewList.Items(activeRow).SubItems.Add(effect1) 'Effect1
