@@ -442,7 +442,7 @@ Public Class frmMain
         ' fails, later clicks for the same number read the browser cookies. IsLogin is cleared
         ' only after a complete list download.
         Static IsLogin As Boolean
-        Static TxtQQ As String
+        Static strLoginQQ As String
         Dim i As Integer
         Dim bolExp As Boolean = ButExp.Enabled
 
@@ -473,10 +473,10 @@ Public Class frmMain
 
             If ChkLogin.Checked Then
                 IsLogin = True
-                TxtQQ = QQ
+                strLoginQQ = QQ
             End If
 
-            If IsLogin = True AndAlso TxtQQ = QQ Then
+            If IsLogin = True AndAlso strLoginQQ = QQ Then
                 '获取登录信息
                 strLoginCookies = WebBrw.Document.Cookie
                 ' The skey cookie is turned into the g_tk query value. This first request asks for
@@ -508,7 +508,7 @@ Public Class frmMain
                            "请在软件主界面稍后出现的腾讯官网引导页获取权限后再尝试获取日志；" & vbCr & _
                            "如果仍然失败，则可能该号码没开通QQ空间或者你没有访问的权限！", vbInformation, "获取日志列表失败")
                     IsLogin = True
-                    TxtQQ = QQ
+                    strLoginQQ = QQ
 
                     Exit Sub
                 End If
