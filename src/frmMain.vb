@@ -370,10 +370,8 @@ Public Class frmMain
             '用 DataAdapter 填充 DataTable
             da.Fill(dt)
 
-            Dim iCount As Integer = dt.Rows.Count
-
-            For Each driver As DataRow In dt.Rows
-                CmbQQNum.Items.Add(driver(0))
+            For Each row As DataRow In dt.Rows
+                CmbQQNum.Items.Add(row(0))
             Next
 
             connect.Close()
