@@ -642,18 +642,18 @@ Public Class frmMain
 
     Private Sub LstViewList_DoubleClick(sender As System.Object, e As System.EventArgs) Handles LstViewList.DoubleClick
         Dim sel = LstViewList.SelectedItems
-        Dim fileReader As String
+        Dim strBlogId As String
 
         If sel.Count > 0 Then
             ' SubItems(5) is the blog id column.
-            fileReader = sel(0).SubItems(5).Text
+            strBlogId = sel(0).SubItems(5).Text
             sel(0).Checked = True
             If flgReadMode = "online" Then
-                Dim StrHtml As String = "http://user.qzone.qq.com/" & QQ & "/blog/" & fileReader
+                Dim strUrl As String = "http://user.qzone.qq.com/" & QQ & "/blog/" & strBlogId
                 ' The sign-in cookies are put back on the page before navigating, so posts that
                 ' need sign-in can open.
                 WebBrw.Document.Cookie = strLoginCookies
-                WebBrw.Navigate(StrHtml)
+                WebBrw.Navigate(strUrl)
             Else
                 Dim strConn As String = "Provider=Microsoft.Jet.OLEDB.4.0; Data source=" & System.Windows.Forms.Application.StartupPath & "\" & "QQBak.mdb"
                 '建立连接
@@ -667,7 +667,7 @@ Public Class frmMain
                 ' 创建一个 DataAdapter 来装填要在 DataTable 中显示的数据
                 Dim da As New OleDbDataAdapter(New OleDbCommand(sql, connect))
                 da.SelectCommand.Parameters.AddWithValue("?", QQ)
-                da.SelectCommand.Parameters.AddWithValue("?", fileReader)
+                da.SelectCommand.Parameters.AddWithValue("?", strBlogId)
 
                 '用 DataAdapter 填充 DataTable
                 da.Fill(dt)
@@ -677,7 +677,7 @@ Public Class frmMain
                 Dim con2 As Integer = dt.Rows.Count
                 Dim commandread As New OleDbCommand(sql, connect)
                 commandread.Parameters.AddWithValue("?", QQ)
-                commandread.Parameters.AddWithValue("?", fileReader)
+                commandread.Parameters.AddWithValue("?", strBlogId)
                 Dim reader As OleDbDataReader = commandread.ExecuteReader
 
                 If con2 > 0 Then
