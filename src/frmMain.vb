@@ -184,7 +184,7 @@ Public Class frmMain
 
         '第二种方法先读取再绑定2
         '读数据同样先建立一个OleDbCommand对象
-        Dim con2 As Integer = dt.Rows.Count
+        Dim iCount As Integer = dt.Rows.Count
         ' The query runs twice. The DataTable above only supplies the row count; this reader
         ' supplies the rows, and it needs the same parameter.
         Dim commandread As New OleDbCommand(sql, connect)
@@ -199,7 +199,7 @@ Public Class frmMain
 
         ' The list is cleared only when rows exist, so an empty result leaves the current list in
         ' place. Rows added here carry subitems up to index 6 (QQ).
-        If con2 > 0 Then
+        If iCount > 0 Then
             LstViewList.Items.Clear()
             While reader.Read
                 intArtId = reader(0)
@@ -674,13 +674,13 @@ Public Class frmMain
 
                 '第二种方法先读取再绑定2
                 '读数据同样先建立一个OleDbCommand对象
-                Dim con2 As Integer = dt.Rows.Count
+                Dim iCount As Integer = dt.Rows.Count
                 Dim commandread As New OleDbCommand(sql, connect)
                 commandread.Parameters.AddWithValue("?", QQ)
                 commandread.Parameters.AddWithValue("?", strBlogId)
                 Dim reader As OleDbDataReader = commandread.ExecuteReader
 
-                If con2 > 0 Then
+                If iCount > 0 Then
                     While reader.Read
                         ' If several rows match, each one replaces DocumentText and the last one
                         ' is shown.
@@ -954,7 +954,7 @@ Public Class frmMain
 
             '第二种方法先读取再绑定2
             '读数据同样先建立一个OleDbCommand对象
-            Dim con2 As Integer = dt.Rows.Count
+            Dim iCount As Integer = dt.Rows.Count
             Dim command1 As New OleDbCommand(sqlQQ, connect)
             command1.Parameters.AddWithValue("?", QQ)
             command1.Parameters.AddWithValue("?", "%" & keyWord & "%")
@@ -966,7 +966,7 @@ Public Class frmMain
             Dim strArtPubTime As String '发布时间
             Dim intArtReNum As Integer '回复数
 
-            If con2 > 0 Then
+            If iCount > 0 Then
                 LstViewList.Items.Clear()
                 While reader.Read
                     intArtId = reader(0)
@@ -1024,9 +1024,9 @@ Public Class frmMain
 
             '第二种方法先读取再绑定2
             '读数据同样先建立一个OleDbCommand对象
-            Dim con2 As Integer = dt.Rows.Count
+            Dim iCount As Integer = dt.Rows.Count
 
-            If con2 > 0 Then
+            If iCount > 0 Then
                 TxtKey.Enabled = True
                 CmbType.Enabled = True
                 ButSearch.Enabled = True
@@ -1110,7 +1110,7 @@ Public Class frmMain
 
                 '第二种方法先读取再绑定2
                 '读数据同样先建立一个OleDbCommand对象
-                Dim con2 As Integer = dt.Rows.Count
+                Dim iCount As Integer = dt.Rows.Count
                 sqlQQ = "SELECT ArtTitle,ArtClass,ArtContent,ArtPubTime  FROM Art WHERE QQ=? AND ArtBlogId=? ORDER BY ArtClass"
                 Dim commandread As New OleDbCommand(sqlQQ, connect)
                 commandread.Parameters.AddWithValue("?", QQ)
@@ -1123,13 +1123,13 @@ Public Class frmMain
                 Dim strArtPubTime As String '发布时间
                 Dim strBody As String
 
-                If con2 < 1 Then
+                If iCount < 1 Then
                     MsgBox("没有查找到当前QQ号码的日志备份，请先备份日志；如果已进行备份操作，请确认对QQBak.mdb文件有写入权限！", MsgBoxStyle.Information, "导出失败")
                     connect.Close()
                     ButExp.Enabled = True
                     ButBak.Enabled = True
                     Exit Sub
-                ElseIf con2 > 0 Then
+                ElseIf iCount > 0 Then
                     Dim strPath As String = Path.Combine(QQ, "Img")
                     If Directory.Exists(strPath) = False Then
                         Directory.CreateDirectory(strPath)
