@@ -732,8 +732,7 @@ Public Class frmMain
                 ' Str gives positive numbers a leading space, which Replace strips. Parts are not
                 ' zero-padded, so the name is "ArtBak" followed by the digits of each part run
                 ' together.
-                Dim bakDate As String() = {"ArtBak", Str(Now.Year), Str(Now.Month), Str(Now.Day), Str(Now.Hour), Str(Now.Minute), Str(Now.Second), Str(Now.Millisecond)}
-                Dim bakTableName = String.Concat(bakDate)
+                Dim bakTableName As String = "ArtBak" & Str(Now.Year) & Str(Now.Month) & Str(Now.Day) & Str(Now.Hour) & Str(Now.Minute) & Str(Now.Second) & Str(Now.Millisecond)
                 bakTableName = Replace(bakTableName, " ", "")
 
                 Dim sqlBak As String = "SELECT * INTO " & bakTableName & " FROM Art"
@@ -758,10 +757,10 @@ Public Class frmMain
                     ' for any QQ, is unchecked. ExecuteScalar gives Nothing when no row matches,
                     ' and Nothing equals "" in VB, so new posts stay checked.
                     Dim sqlQQ As String = "SELECT ArtBlogId FROM Art WHERE ArtBlogId=?"
-                    Dim command30 As New OleDbCommand(sqlQQ, connect)
-                    command30.Parameters.AddWithValue("?", strChkBlogId)
+                    Dim command As New OleDbCommand(sqlQQ, connect)
+                    command.Parameters.AddWithValue("?", strChkBlogId)
 
-                    Dim strExists As String = command30.ExecuteScalar
+                    Dim strExists As String = command.ExecuteScalar
 
                     If strExists <> "" Then
                         chkItem.Checked = False
@@ -803,16 +802,15 @@ Public Class frmMain
                 strArtReNum = chkItem.SubItems(4).Text
                 strArtBlogId = chkItem.SubItems(5).Text
 
-                Dim [gettype] As String
-                [gettype] = GetColValue("config", "GetType")
+                Dim strGetType As String
+                strGetType = GetColValue("config", "GetType")
 
-                Dim getone As String() = {"http://b.qzone.qq.com/cgi-bin/blognew/blog_output_data?uin=", QQ, "&blogid=", strArtBlogId, "&numperpage=30"}
-                Dim getUrl = String.Concat(getone)
+                Dim getUrl As String = "http://b.qzone.qq.com/cgi-bin/blognew/blog_output_data?uin=" & QQ & "&blogid=" & strArtBlogId & "&numperpage=30"
 
                 Dim strArgs(3) As String
                 strArgs(0) = "GetHtml"
                 strArgs(1) = getUrl
-                If [gettype] = "3" Then
+                If strGetType = "3" Then
                     strArgs(2) = "utf-8"
                 Else
                     strArgs(2) = "GB2312"
@@ -1184,10 +1182,10 @@ Public Class frmMain
                         ' An existing file is never overwritten; it is logged as skipped.
                         If File.Exists(gtnl_Url) = False Then
                             TxtBoxLog.AppendText("【" & TimeOfDay & "】正在导出日志:《" & strArtTitle & "》……" & vbCrLf)
-                            Dim [gettype] As String
-                            [gettype] = GetColValue("config", "GetType")
+                            Dim strGetType As String
+                            strGetType = GetColValue("config", "GetType")
 
-                            If [gettype] = "2" Then
+                            If strGetType = "2" Then
 
                                 strBody = GetContent(strArtContent, "blogDetailDiv", "paperPicArea1")
                                 strBody = RepZwUBB(strBody)
