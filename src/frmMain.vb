@@ -1075,9 +1075,9 @@ Public Class frmMain
 
             Dim strConn As String = "Provider=Microsoft.Jet.OLEDB.4.0; Data source=" & System.Windows.Forms.Application.StartupPath & "\" & "QQBak.mdb"
             Dim connect As OleDbConnection = New OleDbConnection(strConn)
-            Dim gntl_Abs As String = ""
+            Dim strIndexAbs As String = ""
 
-            Dim gntl_Ctn As String = ""
+            Dim strIndexCtn As String = ""
 
             ' Reposts (ZzFlag "1") are exported only when BlogEffect is "3"; a stored row (offline
             ' or search list) has no ZzFlag and stays.
@@ -1160,27 +1160,27 @@ Public Class frmMain
                         ' Each class gets one link in the abstract part and one named anchor in
                         ' the content part of the index. The anchor is "#Cls" plus the minute, the
                         ' second and a random 1 to 10000, so it differs between runs.
-                        If InStr(gntl_Abs, strArtClass) <= 0 Then
+                        If InStr(strIndexAbs, strArtClass) <= 0 Then
                             Randomize()
                             Dim strUrl As String = "#Cls" & Now().Minute & Now().Second() & Int((10000 * Rnd()) + 1).ToString
-                            gntl_Abs = gntl_Abs & "<a href=" & """" + strUrl + """" + ">" & strArtClass & "</a><br />"
-                            gntl_Ctn = gntl_Ctn & "<a name=" & """" + strUrl + """ id=" + """" + strUrl + """" + "></a><b>" & strArtClass & "</b><br />"
+                            strIndexAbs = strIndexAbs & "<a href=" & """" + strUrl + """" + ">" & strArtClass & "</a><br />"
+                            strIndexCtn = strIndexCtn & "<a name=" & """" + strUrl + """ id=" + """" + strUrl + """" + "></a><b>" & strArtClass & "</b><br />"
                         End If
 
                         Dim exptype As String
                         exptype = GetColValue("config", "ExpType")
 
-                        Dim gtnl_Url As String
+                        Dim strExpFile As String
                         If exptype = "html" Then
-                            gtnl_Url = Path.Combine(QQ, strClassDir, strTitleFile & ".htm")
+                            strExpFile = Path.Combine(QQ, strClassDir, strTitleFile & ".htm")
                         ElseIf exptype = "doc" Then
-                            gtnl_Url = Path.Combine(QQ, strClassDir, strTitleFile & ".doc")
+                            strExpFile = Path.Combine(QQ, strClassDir, strTitleFile & ".doc")
                         Else
-                            gtnl_Url = Path.Combine(QQ, strClassDir, strTitleFile & ".txt")
+                            strExpFile = Path.Combine(QQ, strClassDir, strTitleFile & ".txt")
                         End If
 
                         ' An existing file is never overwritten; it is logged as skipped.
-                        If File.Exists(gtnl_Url) = False Then
+                        If File.Exists(strExpFile) = False Then
                             TxtBoxLog.AppendText("【" & TimeOfDay & "】正在导出日志:《" & strArtTitle & "》……" & vbCrLf)
                             Dim strGetType As String
                             strGetType = GetColValue("config", "GetType")
@@ -1216,11 +1216,11 @@ Public Class frmMain
 
                                 ' Encoding.Unicode writes UTF-16 little-endian with a byte order
                                 ' mark.
-                                Using sw = New StreamWriter(gtnl_Url, False, Encoding.Unicode) 'ASCII,UTF8,Unicode,UTF32
+                                Using sw = New StreamWriter(strExpFile, False, Encoding.Unicode) 'ASCII,UTF8,Unicode,UTF32
                                     sw.WriteLine(strArtContent)
 
                                     TxtBoxLog.AppendText("【" & TimeOfDay & "】日志:《" & strArtTitle & "》导出完毕" & "(进度:" & i + 1 & "/" & chkItems.Count & ")" & vbCrLf)
-                                    TxtBoxLog.AppendText("保存在" & Directory.GetCurrentDirectory() & "\" & gtnl_Url & vbCrLf)
+                                    TxtBoxLog.AppendText("保存在" & Directory.GetCurrentDirectory() & "\" & strExpFile & vbCrLf)
                                     TxtBoxLog.ScrollToCaret()
                                     sw.Flush()
                                     sw.Close()
@@ -1229,11 +1229,11 @@ Public Class frmMain
                                 ' The link drops everything up to the first directory separator,
                                 ' making it relative to the number's folder. For example,
                                 ' "12345\Diary\Post.htm" becomes "Diary\Post.htm".
-                                gntl_Ctn = gntl_Ctn & "<a href=" & """" & Mid(gtnl_Url, InStr(gtnl_Url, Path.DirectorySeparatorChar) + 1) & """>" & strArtTitle & "</a>" & "     (" + strArtPubTime + ")" & "<br />"
+                                strIndexCtn = strIndexCtn & "<a href=" & """" & Mid(strExpFile, InStr(strExpFile, Path.DirectorySeparatorChar) + 1) & """>" & strArtTitle & "</a>" & "     (" + strArtPubTime + ")" & "<br />"
 
                                 ' The index is rewritten after every exported post, so an
                                 ' interrupted run still leaves one covering the posts done so far.
-                                CreatWebIndex(QQ, QQ & "的空间", gntl_Abs, gntl_Ctn, Now())
+                                CreatWebIndex(QQ, QQ & "的空间", strIndexAbs, strIndexCtn, Now())
                             Else
                                 strBody = GetContent(strArtContent, "<div id=" & """" & "entry_content" & """", "</div>")
                                 MsgBox("手机模式正在完善中，请先设置为完整模式", MsgBoxStyle.Information)
