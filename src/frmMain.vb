@@ -569,10 +569,9 @@ Public Class frmMain
                     MsgBox("下载日志列表过程出现了错误，请查看日志获取详细信息！", vbCritical, "下载代码出错")
                     Exit Sub
                 Else
-                    Dim strHtml As String = strHtmlCode
                     TxtBoxLog.Text &= "【" & TimeOfDay & "】开始下载第" & Str(i * 100 + 1) & "—" & Str((i + 1) * 100) & "篇日志" & vbCrLf
 
-                    GetArtList(strHtml, i)
+                    GetArtList(strHtmlCode, i)
 
                 End If
             Next i
