@@ -406,9 +406,9 @@ Public Class frmMain
 
     End Sub
     Private Sub CmbQQNum_KeyPress(sender As Object, e As System.Windows.Forms.KeyPressEventArgs) Handles CmbQQNum.KeyPress
-        ' Only digits and backspace (Chr(8)) are accepted as typed. CmbQQNum_LostFocus checks the
+        ' Only digits and backspace are accepted as typed. CmbQQNum_LostFocus checks the
         ' whole text again.
-        If Char.IsDigit(e.KeyChar) Or e.KeyChar = Chr(8) Then
+        If Char.IsDigit(e.KeyChar) Or e.KeyChar = ControlChars.Back Then
             '只能输入数字和删除键
             e.Handled = False
         Else
