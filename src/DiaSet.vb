@@ -13,7 +13,7 @@ Public Class DiaSet
     ''' each query rather than held open.
     ''' </summary>
     Dim myConnection As New OleDbConnection("Provider=Microsoft.Jet.OLEDB.4.0;Data Source=" & Application.StartupPath & "\QQBak.mdb")
-    Dim mySelectQuery As String
+    Dim myQuery As String
 
     Private Sub OK_Button_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles ButOk.Click
         '确定
@@ -55,11 +55,11 @@ Public Class DiaSet
 
         ' OLE DB binds "?" placeholders by position, so the "@QQ" name below only has to fill the
         ' single placeholder.
-        mySelectQuery = "UPDATE Config SET GetType='" & strGetType & "',BakType='" & strBakType & "',ExpType='" & strExpType & "',IsDownPic=" & bolDownPic & ",BlogEffect='" & strBlogEffect & "' WHERE QQ=?"
+        myQuery = "UPDATE Config SET GetType='" & strGetType & "',BakType='" & strBakType & "',ExpType='" & strExpType & "',IsDownPic=" & bolDownPic & ",BlogEffect='" & strBlogEffect & "' WHERE QQ=?"
 
-        Dim myDoCommand1 As New OleDbCommand(mySelectQuery, myConnection)
-        myDoCommand1.Parameters.AddWithValue("@QQ", QQ)
-        myDoCommand1.ExecuteNonQuery()
+        Dim myDoCommand As New OleDbCommand(myQuery, myConnection)
+        myDoCommand.Parameters.AddWithValue("@QQ", QQ)
+        myDoCommand.ExecuteNonQuery()
         myConnection.Close()
         MsgBox("参数设置成功！", MsgBoxStyle.Information Or MsgBoxStyle.OkOnly, "成功")
         Me.Close()
@@ -88,16 +88,16 @@ Public Class DiaSet
         Else
             QQ = frmMain.CmbQQNum.Text
         End If
-        mySelectQuery = "SELECT QQ,GetType,BakType,ExpType,IsDownPic,BlogEffect  FROM Config WHERE QQ=? "
+        myQuery = "SELECT QQ,GetType,BakType,ExpType,IsDownPic,BlogEffect  FROM Config WHERE QQ=? "
 
         Dim i As Integer
 
         myConnection.Open()
         Dim myDataTable As New DataTable
-        Dim mySelectCommand As New OleDbCommand(mySelectQuery, myConnection)
+        Dim mySelectCommand As New OleDbCommand(myQuery, myConnection)
         mySelectCommand.Parameters.AddWithValue("@QQ", QQ)
-        Dim myDataAdapter1 As New OleDbDataAdapter(mySelectCommand)
-        myDataAdapter1.Fill(myDataTable)
+        Dim myDataAdapter As New OleDbDataAdapter(mySelectCommand)
+        myDataAdapter.Fill(myDataTable)
 
         i = myDataTable.Rows.Count
 
@@ -153,8 +153,8 @@ Public Class DiaSet
         Else
             ' A new account gets these defaults: full mode, full backup, HTML, download pictures,
             ' level 3.
-            mySelectQuery = "INSERT INTO Config(QQ,GetType,BakType,ExpType,IsDownPic,BlogEffect) VALUES(?,'2','1','html',True,'3')"
-            Dim myDoCommand As New OleDbCommand(mySelectQuery, myConnection)
+            myQuery = "INSERT INTO Config(QQ,GetType,BakType,ExpType,IsDownPic,BlogEffect) VALUES(?,'2','1','html',True,'3')"
+            Dim myDoCommand As New OleDbCommand(myQuery, myConnection)
             myDoCommand.Parameters.AddWithValue("@QQ", QQ)
             myDoCommand.ExecuteNonQuery()
 
