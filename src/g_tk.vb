@@ -22,7 +22,7 @@ Module g_tk
 
 
     Function get_gtk(ByVal str As String) As String
-        Dim hash As String = CStr(5381)
+        Dim hash As String = "5381"
         Dim f As Decimal
         For i As Integer = 1 To Len(str)
             f = CDec(BinaryCalc.SLA(CDec(hash), 5))
