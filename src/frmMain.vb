@@ -481,8 +481,8 @@ Public Class frmMain
                 ' only 10 posts, to learn the total count.
                 strSkey = g_tk.GetSkey(strLoginCookies)
                 strSkey = g_tk.get_gtk(strSkey)
-                Dim strUrl1 As String = "http://b.qzone.qq.com/cgi-bin/blognew/get_abs?hostUin=" & QQ & "&blogType=0&statYear=2012&reqInfo=7&pos=0&num=10&sortType=0&g_tk=" & strSkey
-                Dim strLoginHtmls As String = GetHtml(strUrl1, strLoginCookies)
+                Dim strUrl As String = "http://b.qzone.qq.com/cgi-bin/blognew/get_abs?hostUin=" & QQ & "&blogType=0&statYear=2012&reqInfo=7&pos=0&num=10&sortType=0&g_tk=" & strSkey
+                Dim strLoginHtmls As String = GetHtml(strUrl, strLoginCookies)
                 intCount = GetArtCount(strLoginHtmls)
                 If intCount = 0 Then
                     MsgBox("获取登录信息失败，请重试！如果确认已经登录或有访问权限仍有此提示，请联系我们寻求技术支持。", vbInformation, "登录失败")
@@ -867,11 +867,11 @@ Public Class frmMain
 
                 '存入数据库
 
-                Dim sqlQQ1 As String = "INSERT INTO Art(QQ,ArtTitle,ArtBlogId,ArtClass,ArtContent,ArtPubTime,ArtReNum,BakTime) VALUES(?,?,?,?,?,?,?,?)"
+                Dim sqlQQ As String = "INSERT INTO Art(QQ,ArtTitle,ArtBlogId,ArtClass,ArtContent,ArtPubTime,ArtReNum,BakTime) VALUES(?,?,?,?,?,?,?,?)"
 
                 ' Values bind in the order of the INSERT column list. Dates are stored as text
                 ' through CStr, so their form follows the current culture.
-                Dim command As New OleDbCommand(sqlQQ1, connect)
+                Dim command As New OleDbCommand(sqlQQ, connect)
                 command.Parameters.AddWithValue("?", QQ)
                 command.Parameters.AddWithValue("?", strArtTitle)
                 command.Parameters.AddWithValue("?", strArtBlogId)
@@ -952,10 +952,10 @@ Public Class frmMain
             '第二种方法先读取再绑定2
             '读数据同样先建立一个OleDbCommand对象
             Dim iCount As Integer = dt.Rows.Count
-            Dim command1 As New OleDbCommand(sqlQQ, connect)
-            command1.Parameters.AddWithValue("?", QQ)
-            command1.Parameters.AddWithValue("?", "%" & keyWord & "%")
-            Dim reader As OleDbDataReader = command1.ExecuteReader
+            Dim commandread As New OleDbCommand(sqlQQ, connect)
+            commandread.Parameters.AddWithValue("?", QQ)
+            commandread.Parameters.AddWithValue("?", "%" & keyWord & "%")
+            Dim reader As OleDbDataReader = commandread.ExecuteReader
 
             Dim intArtId As Integer '编号
             Dim strArtClass As String '分类
