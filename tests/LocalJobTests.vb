@@ -10,7 +10,7 @@ Public Class LocalJobTests
     <Fact>
     Public Sub StartShowsTheWindowFilledFromConfig()
         Ui.Start()
-        Ui.Sql("INSERT INTO Config(QQ,GetType,BakType,ExpType,IsDownPic,BlogEffect) VALUES('10001','2','1','html',1,'3')")
+        ServerJobTests.Config("10001", "1", "html", "3")
         Dim form As frmMain = Nothing
         Ui.Run(Sub()
                    My.MyProject.Forms.frmMain = Nothing
@@ -141,7 +141,7 @@ Public Class LocalJobTests
     <Fact>
     Public Sub OfflineExportWithBlogEffect2WritesTheStoredPost()
         Dim form As frmMain = Ui.Start()
-        Ui.Sql("INSERT INTO Config(QQ,GetType,BakType,ExpType,IsDownPic,BlogEffect) VALUES('10001','2','1','html',1,'2')")
+        ServerJobTests.Config("10001", "1", "html", "2")
         AddPost("10001", 11, "春天", "日记", "<p>花开</p>")
         Ui.Run(Sub()
                    QQ = "10001"

@@ -3,7 +3,7 @@
 ''' </summary>
 <Collection("ui")>
 Public Class ServerJobTests
-    Private Shared Sub Config(strQQ As String, strBakType As String, strExpType As String, strBlogEffect As String)
+    Friend Shared Sub Config(strQQ As String, strBakType As String, strExpType As String, strBlogEffect As String)
         Ui.Sql("INSERT INTO Config(QQ,GetType,BakType,ExpType,IsDownPic,BlogEffect) VALUES(?,'2',?,?,1,?)", strQQ, strBakType, strExpType, strBlogEffect)
     End Sub
 
