@@ -200,6 +200,9 @@ Public Class frmMain
         ' The list is cleared only when rows exist, so an empty result leaves the current list in
         ' place. Rows added here carry subitems up to index 6 (QQ).
         If iCount > 0 Then
+            ' The list is filled unsorted and sorted once, as the header shows, when the fill ends.
+            Dim sorter As IComparer = LstViewList.ListViewItemSorter
+            LstViewList.ListViewItemSorter = Nothing
             LstViewList.Items.Clear()
             While reader.Read
                 intArtId = reader(0)
@@ -224,6 +227,7 @@ Public Class frmMain
 
                 activeRow += 1
             End While
+            LstViewList.ListViewItemSorter = sorter
         Else
             MsgBox("般若QQ日志备份工具提醒您，没有查询到当前QQ的离线日志，请切换到在线模式下载后再使用离线阅读！", MsgBoxStyle.Information, "提示信息")
         End If
@@ -443,6 +447,8 @@ Public Class frmMain
         Static strLoginQQ As String
         Dim i As Integer
         Dim bolExp As Boolean = ButExp.Enabled
+        ' The sort the user chose, put aside while GetArtList fills the list and set back at the end.
+        Dim sorter As IComparer = LstViewList.ListViewItemSorter
 
         Try
 
@@ -512,6 +518,7 @@ Public Class frmMain
                 End If
             End If
 
+            LstViewList.ListViewItemSorter = Nothing
             LstViewList.Items.Clear()
             CmbQQNum.Enabled = False
             ButGetList.Enabled = False
@@ -583,6 +590,7 @@ Public Class frmMain
         Catch ex As Exception
             MsgBox("获取日志列表时出现了以下错误：" + vbCrLf + ex.Message)
         Finally
+            LstViewList.ListViewItemSorter = sorter
             ' A download that was cancelled or failed gives back the controls it disabled.
             If ButGetList.Enabled = False Then
                 CmbQQNum.Enabled = True
@@ -964,6 +972,9 @@ Public Class frmMain
             Dim intArtReNum As Integer '回复数
 
             If iCount > 0 Then
+                ' The list is filled unsorted and sorted once, as the header shows, when the fill ends.
+                Dim sorter As IComparer = LstViewList.ListViewItemSorter
+                LstViewList.ListViewItemSorter = Nothing
                 LstViewList.Items.Clear()
                 While reader.Read
                     intArtId = reader(0)
@@ -987,6 +998,7 @@ Public Class frmMain
                     LstViewList.Items(activeRow).SubItems.Add(QQ) '所属QQ
                     activeRow += 1
                 End While
+                LstViewList.ListViewItemSorter = sorter
             Else
                 MsgBox("没有查询到相关内容！", MsgBoxStyle.Information, "提示信息")
             End If

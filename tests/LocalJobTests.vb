@@ -75,6 +75,14 @@ Public Class LocalJobTests
                    Ui.Raise(form.LstViewList, "OnColumnClick", New ColumnClickEventArgs(2))
                    Assert.Equal({"c", "b", "a"}, Ui.Column(form, 2))
                    Assert.Equal("↓ 日志标题", form.LstViewList.Columns(2).Text)
+                   ' The sort stays in force: the offline list comes in the header's order, each row whole.
+                   AddPost("10001", 11, "p", "日记", "")
+                   AddPost("10001", 12, "q", "日记", "")
+                   form.CmbQQNum.Text = "10001"
+                   Ui.Raise(form.CmbQQNum, "OnLostFocus", EventArgs.Empty)
+                   form.ButBrow.PerformClick()
+                   Assert.Equal({"q", "p"}, Ui.Column(form, 2))
+                   Assert.Equal({"12", "11"}, Ui.Column(form, 5))
                End Sub)
     End Sub
 

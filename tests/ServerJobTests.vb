@@ -84,6 +84,13 @@ Public Class ServerJobTests
                    Download(form, "10001")
                    Assert.StartsWith("确认|列表中已经存在日志", Ui.Boxes.Last())
                    Assert.Equal(100, form.LstViewList.Items.Count)
+                   ' After two header clicks (↓ 序号) the new list is whole and in the header's order.
+                   Ui.Raise(form.LstViewList, "OnColumnClick", New ColumnClickEventArgs(0))
+                   Ui.Raise(form.LstViewList, "OnColumnClick", New ColumnClickEventArgs(0))
+                   Ui.Answers.Enqueue(DialogResult.Yes)
+                   Download(form, "10001")
+                   Assert.Equal({"5", "4", "3", "2", "1"}, Ui.Column(form, 0))
+                   Assert.Equal({"1288001005", "1288001004", "1288001003", "1288001002", "1288001001"}, Ui.Column(form, 5))
                End Sub)
     End Sub
 
