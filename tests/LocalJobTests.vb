@@ -78,8 +78,7 @@ Public Class LocalJobTests
                    ' The sort stays in force: the offline list comes in the header's order, each row whole.
                    AddPost("10001", 11, "p", "日记", "")
                    AddPost("10001", 12, "q", "日记", "")
-                   form.CmbQQNum.Text = "10001"
-                   Ui.Raise(form.CmbQQNum, "OnLostFocus", EventArgs.Empty)
+                   QQ = "10001"
                    form.ButBrow.PerformClick()
                    Assert.Equal({"q", "p"}, Ui.Column(form, 2))
                    Assert.Equal({"12", "11"}, Ui.Column(form, 5))
